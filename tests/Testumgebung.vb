@@ -1,0 +1,69 @@
+Imports System.Reflection
+
+' Gemeinsame Umgebung der Tests: eine eigene Mono-Registry und ein eigener %Tmp%-Ordner, damit die
+' Tests die der Maschine nicht berühren, und Antworten auf Meldungsfenster.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Module Testumgebung
+    Public ReadOnly Ordner As String = Vorbereiten()
+    Public Const OLEDBSchluessel As String = "SOFTWARE\Microsoft\Microsoft OLE DB Driver for SQL Server\CurrentVersion"
+    Public Const ODBCSchluessel As String = "SOFTWARE\Microsoft\Microsoft ODBC Driver 17 for SQL Server\CurrentVersion"
+
+    Private Function Vorbereiten() As String
+        Dim myOrdner As String = Path.Combine(Path.GetTempPath(), "KPPPTTests_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(myOrdner)
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(myOrdner, "registry"))
+        Environment.SetEnvironmentVariable("Tmp", myOrdner)
+        Return myOrdner
+    End Function
+
+    ''' <summary>Leert die Test-Registry und setzt die genannten Schlüssel unter HKLM.</summary>
+    Public Sub Registry_mit(ParamArray pSchluessel As String())
+        If Ordner Is Nothing Then Exit Sub
+        For Each myZweig In {"SOFTWARE\Microsoft", "SOFTWARE\LORDAVEX"}
+            Registry.LocalMachine.DeleteSubKeyTree(myZweig, False)
+        Next
+        Registry.ClassesRoot.DeleteSubKeyTree("Access.Application", False)
+        For Each mySchluessel In pSchluessel
+            Registry.LocalMachine.CreateSubKey(mySchluessel).Close()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Führt pAktion aus und beantwortet jedes Meldungsfenster, das sie öffnet, mit pAntwort.
+    ''' Gibt die Texte der Meldungen zurück.
+    ''' </summary>
+    Public Function Meldungen(pAntwort As DialogResult, pAktion As Action) As List(Of String)
+        Dim myTexte As New List(Of String)
+        Using myUhr As New Timer With {.Interval = 50}
+            AddHandler myUhr.Tick,
+                Sub()
+                    For Each myForm In Application.OpenForms.Cast(Of Form).ToList()
+                        If myForm.GetType().Name = "MessageBoxForm" AndAlso myForm.Visible Then
+                            myTexte.Add(CStr(myForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(myForm)))
+                            myForm.DialogResult = pAntwort
+                        End If
+                    Next
+                End Sub
+            myUhr.Start()
+            pAktion()
+        End Using
+        Return myTexte
+    End Function
+End Module
+
+''' <summary>Basis der Tests, die Formulare öffnen: schließt danach alle Standardinstanzen.</summary>
+Public MustInherit Class Formtest
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        With SetupKPPPT_Local.My.MyProject.Forms
+            .SQLAnbindung = Nothing
+            .FrontendInstallieren = Nothing
+            .UnInstall = Nothing
+            .Setup = Nothing
+        End With
+        ' Wie Abbrechen: das Protokoll schließen, damit der nächste Start es neu öffnen kann.
+        SetupKPPPT_Local.gLogW?.Close()
+    End Sub
+End Class
