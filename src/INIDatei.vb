@@ -8,6 +8,8 @@ Imports System.Text
 ''' </summary>
 Public Class INIDatei
     Private ReadOnly mPfad As String
+    ' Ohne Byte-Order-Mark, wo die Standardcodierung UTF-8 ist (Mono), sonst läse niemand den ersten Abschnitt.
+    Private Shared ReadOnly mCodierung As Encoding = If(Encoding.Default.CodePage = 65001, New UTF8Encoding(False), Encoding.Default)
 
     Public Sub New(pPfad As String)
         mPfad = pPfad
@@ -18,7 +20,7 @@ Public Class INIDatei
         Dim myWert As String = pStandard
         Dim myAbschnitt As String = Nothing
         If File.Exists(mPfad) Then
-            For Each myZeile In File.ReadAllLines(mPfad, Encoding.Default)
+            For Each myZeile In File.ReadAllLines(mPfad, mCodierung)
                 Dim myText As String = myZeile.Trim()
                 If IstAbschnitt(myText) Then
                     myAbschnitt = myText.Substring(1, myText.Length - 2).Trim()
@@ -35,7 +37,7 @@ Public Class INIDatei
     ''' <summary>Setzt pSchluessel in pAbschnitt auf pWert; legt Datei, Abschnitt und Schlüssel bei Bedarf an.</summary>
     Public Sub WertSchreiben(pAbschnitt As String, pSchluessel As String, pWert As String)
         Dim myZeilen As New List(Of String)
-        If File.Exists(mPfad) Then myZeilen.AddRange(File.ReadAllLines(mPfad, Encoding.Default))
+        If File.Exists(mPfad) Then myZeilen.AddRange(File.ReadAllLines(mPfad, mCodierung))
         Dim myAbschnitt As String = Nothing
         Dim myEinfuegen As Integer = -1 ' Nach dieser Zeile kommt ein neuer Schlüssel in den Abschnitt.
         For i = 0 To myZeilen.Count - 1
@@ -58,7 +60,7 @@ Public Class INIDatei
         ElseIf myEinfuegen >= 0 Then
             myZeilen.Insert(myEinfuegen + 1, pSchluessel & "=" & pWert)
         End If
-        File.WriteAllLines(mPfad, myZeilen, Encoding.Default)
+        File.WriteAllLines(mPfad, myZeilen, mCodierung)
     End Sub
 
     Private Shared Function IstAbschnitt(pText As String) As Boolean

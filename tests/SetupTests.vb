@@ -25,4 +25,35 @@ Public Class SetupTests
         Assert.Equal("Hinweise zur Installation:", mySetup.Starttext.Text)
         Assert.Contains("keine erreichbaren SQL Server", mySetup.OfficePfad.Text)
     End Sub
+
+    <Fact>
+    Public Sub Die_Treiber_werden_installiert_danach_laeuft_die_Systempruefung()
+        Registry_mit()
+        Dim mySetup = SetupKPPPT_Local.My.MyProject.Forms.Setup
+        mySetup.Show()
+        mySetup.MSSQLOLEDB.PerformClick()
+        Assert.NotNull(Registry.LocalMachine.OpenSubKey(OLEDBSchluessel))
+        Assert.False(mySetup.MSSQLOLEDB.Enabled)
+        Assert.False(mySetup.SQLDB.Enabled)
+        mySetup.MSSQLODBC.PerformClick()
+        Assert.NotNull(Registry.LocalMachine.OpenSubKey(ODBCSchluessel))
+        Assert.False(mySetup.MSSQLODBC.Enabled)
+        Assert.True(mySetup.SQLDB.Enabled)
+        Assert.Equal("Hinweise zur Installation:", mySetup.Starttext.Text)
+        Dim myProtokoll As String = Protokoll()
+        Assert.Contains("Installation SQL Server OLEDB abgeschlossen.", myProtokoll)
+        Assert.Contains("Installation SQL Server ODBC abgeschlossen.", myProtokoll)
+        Assert.Contains("Systemprüfung abgeschlossen", myProtokoll)
+    End Sub
+
+    <Fact>
+    Public Sub Abbrechen_schliesst_das_Protokoll_und_das_Setup()
+        Registry_mit(OLEDBSchluessel, ODBCSchluessel)
+        Dim mySetup = SetupKPPPT_Local.My.MyProject.Forms.Setup
+        mySetup.Show()
+        Dim myTexte = Meldungen(DialogResult.Yes, Sub() mySetup.Abbrechen.PerformClick())
+        Assert.Equal({"Installationsprotokoll ansehen?"}, myTexte)
+        Assert.Null(gLogW.BaseStream)
+        Assert.True(mySetup.IsDisposed)
+    End Sub
 End Class

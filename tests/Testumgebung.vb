@@ -1,7 +1,8 @@
 Imports System.Reflection
 
-' Gemeinsame Umgebung der Tests: eine eigene Mono-Registry und ein eigener %Tmp%-Ordner, damit die
-' Tests die der Maschine nicht berühren, und Antworten auf Meldungsfenster.
+' Gemeinsame Umgebung der Tests: eine eigene Mono-Registry, eigene %Tmp%-, Desktop- und
+' Startmenüordner, damit die Tests die der Maschine nicht berühren, die Stand-ins aus stubs/ auf
+' PATH, und Antworten auf Meldungsfenster.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Module Testumgebung
@@ -11,9 +12,17 @@ Public Module Testumgebung
 
     Private Function Vorbereiten() As String
         Dim myOrdner As String = Path.Combine(Path.GetTempPath(), "KPPPTTests_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(myOrdner)
+        System.IO.Directory.CreateDirectory(myOrdner)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(myOrdner, "registry"))
         Environment.SetEnvironmentVariable("Tmp", myOrdner)
+        Environment.SetEnvironmentVariable("PUBLIC", myOrdner)
+        Environment.SetEnvironmentVariable("ALLUSERSPROFILE", myOrdner)
+        Dim myStubs As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until System.IO.Directory.Exists(Path.Combine(myStubs.FullName, "stubs"))
+            myStubs = myStubs.Parent
+        Loop
+        Dim myPfad As String = Path.Combine(myStubs.FullName, "stubs")
+        Environment.SetEnvironmentVariable("PATH", myPfad & ":" & Path.Combine(myPfad, "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Return myOrdner
     End Function
 
@@ -28,6 +37,12 @@ Public Module Testumgebung
             Registry.LocalMachine.CreateSubKey(mySchluessel).Close()
         Next
     End Sub
+
+    ''' <summary>Schließt das Installationsprotokoll wie Abbrechen und gibt seinen Text zurück.</summary>
+    Public Function Protokoll() As String
+        SetupKPPPT_Local.gLogW.Close()
+        Return File.ReadAllText(SetupKPPPT_Local.gLogdatei)
+    End Function
 
     ''' <summary>
     ''' Führt pAktion aus und beantwortet jedes Meldungsfenster, das sie öffnet, mit pAntwort.
