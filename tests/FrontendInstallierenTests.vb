@@ -12,14 +12,8 @@ Public Class FrontendInstallierenTests
         gSQLUser = "kppuser"
         gSQLPasswort = "Geheim1"
         gServermitPort = "localhost,1433"
-        With SetupKPPPT_Local.My.MyProject.Forms
-            .Setup.Show()
-            .Setup.Frontend_Installation.PerformClick()
-            Dim myFenster = .FrontendInstallieren
-            myFenster.Installationspfad.Text = mZiel
-            myFenster.Exportpfad.Text = pExportpfad
-            Return Meldungen(DialogResult.OK, Sub() myFenster.InstallKPPAT.PerformClick())
-        End With
+        SetupKPPPT_Local.My.MyProject.Forms.Setup.Show()
+        Return Anwendung_installieren(mZiel, pExportpfad)
     End Function
 
     <Fact>

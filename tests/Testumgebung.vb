@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports SetupKPPPT_Local
 
 ' Gemeinsame Umgebung der Tests: eine eigene Mono-Registry, eigene %Tmp%-, Desktop- und
 ' Startmenüordner, damit die Tests die der Maschine nicht berühren, die Stand-ins aus stubs/ auf
@@ -6,6 +7,7 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Module Testumgebung
+    Public Stubs As String
     Public ReadOnly Ordner As String = Vorbereiten()
     Public Const OLEDBSchluessel As String = "SOFTWARE\Microsoft\Microsoft OLE DB Driver for SQL Server\CurrentVersion"
     Public Const ODBCSchluessel As String = "SOFTWARE\Microsoft\Microsoft ODBC Driver 17 for SQL Server\CurrentVersion"
@@ -21,15 +23,15 @@ Public Module Testumgebung
         Do Until System.IO.Directory.Exists(Path.Combine(myStubs.FullName, "stubs"))
             myStubs = myStubs.Parent
         Loop
-        Dim myPfad As String = Path.Combine(myStubs.FullName, "stubs")
-        Environment.SetEnvironmentVariable("PATH", myPfad & ":" & Path.Combine(myPfad, "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Stubs = Path.Combine(myStubs.FullName, "stubs")
+        Environment.SetEnvironmentVariable("PATH", Stubs & ":" & Path.Combine(Stubs, "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Return myOrdner
     End Function
 
     ''' <summary>Leert die Test-Registry und setzt die genannten Schlüssel unter HKLM.</summary>
     Public Sub Registry_mit(ParamArray pSchluessel As String())
         If Ordner Is Nothing Then Exit Sub
-        For Each myZweig In {"SOFTWARE\Microsoft", "SOFTWARE\LORDAVEX"}
+        For Each myZweig In {OLEDBSchluessel, ODBCSchluessel, gRegKeyPath}
             Registry.LocalMachine.DeleteSubKeyTree(myZweig, False)
         Next
         Registry.ClassesRoot.DeleteSubKeyTree("Access.Application", False)
@@ -37,6 +39,17 @@ Public Module Testumgebung
             Registry.LocalMachine.CreateSubKey(mySchluessel).Close()
         Next
     End Sub
+
+    ''' <summary>Installiert die Anwendung über das geöffnete Setup; gibt die Meldungen zurück.</summary>
+    Public Function Anwendung_installieren(pZiel As String, pExportpfad As String) As List(Of String)
+        With SetupKPPPT_Local.My.MyProject.Forms
+            .Setup.Frontend_Installation.PerformClick()
+            Dim myFenster = .FrontendInstallieren
+            myFenster.Installationspfad.Text = pZiel
+            myFenster.Exportpfad.Text = pExportpfad
+            Return Meldungen(DialogResult.OK, Sub() myFenster.InstallKPPAT.PerformClick())
+        End With
+    End Function
 
     ''' <summary>Schließt das Installationsprotokoll wie Abbrechen und gibt seinen Text zurück.</summary>
     Public Function Protokoll() As String
