@@ -7,12 +7,11 @@ Public Class FrontendInstallierenTests
 
     ' Die Anwendung wird nach der Datenbank installiert, deren Angaben DB_Anhaengen_SQL hinterlässt.
     Private Function Installieren(pExportpfad As String) As List(Of String)
-        Registry_mit(OLEDBSchluessel, ODBCSchluessel)
         gSQLDBNAme = "KPPDB"
         gSQLUser = "kppuser"
         gSQLPasswort = "Geheim1"
         gServermitPort = "localhost,1433"
-        SetupKPPPT_Local.My.MyProject.Forms.Setup.Show()
+        Setup_starten(OLEDBSchluessel, ODBCSchluessel)
         Return Anwendung_installieren(mZiel, pExportpfad)
     End Function
 

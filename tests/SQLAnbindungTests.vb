@@ -4,10 +4,8 @@ Public Class SQLAnbindungTests
     Inherits Formtest
 
     Private Function Dialog_oeffnen() As SQLAnbindung
-        Registry_mit(OLEDBSchluessel, ODBCSchluessel)
+        Setup_starten(OLEDBSchluessel, ODBCSchluessel).SQLDB.PerformClick()
         With SetupKPPPT_Local.My.MyProject.Forms
-            .Setup.Show()
-            .Setup.SQLDB.PerformClick()
             Dim myDialog = .SQLAnbindung
             myDialog.MeineServer.Text = "localhost"
             myDialog.Felder_oeffnen()

@@ -5,9 +5,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub Ohne_Treiber_sind_Datenbank_und_Anwendung_gesperrt()
-        Registry_mit()
-        Dim mySetup = SetupKPPPT_Local.My.MyProject.Forms.Setup
-        mySetup.Show()
+        Dim mySetup = Setup_starten()
         Assert.False(mySetup.SQLDB.Enabled)
         Assert.False(mySetup.Frontend_Installation.Enabled)
         Assert.True(mySetup.MSSQLOLEDB.Enabled)
@@ -16,9 +14,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub Mit_beiden_Treibern_laeuft_die_Systempruefung()
-        Registry_mit(OLEDBSchluessel, ODBCSchluessel)
-        Dim mySetup = SetupKPPPT_Local.My.MyProject.Forms.Setup
-        mySetup.Show()
+        Dim mySetup = Setup_starten(OLEDBSchluessel, ODBCSchluessel)
         Assert.True(mySetup.SQLDB.Enabled)
         Assert.True(mySetup.Frontend_Installation.Enabled)
         Assert.False(mySetup.MSSQLODBC.Enabled)
@@ -28,9 +24,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub Die_Treiber_werden_installiert_danach_laeuft_die_Systempruefung()
-        Registry_mit()
-        Dim mySetup = SetupKPPPT_Local.My.MyProject.Forms.Setup
-        mySetup.Show()
+        Dim mySetup = Setup_starten()
         mySetup.MSSQLOLEDB.PerformClick()
         Assert.NotNull(Registry.LocalMachine.OpenSubKey(OLEDBSchluessel))
         Assert.False(mySetup.MSSQLOLEDB.Enabled)
@@ -48,9 +42,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub Abbrechen_schliesst_das_Protokoll_und_das_Setup()
-        Registry_mit(OLEDBSchluessel, ODBCSchluessel)
-        Dim mySetup = SetupKPPPT_Local.My.MyProject.Forms.Setup
-        mySetup.Show()
+        Dim mySetup = Setup_starten(OLEDBSchluessel, ODBCSchluessel)
         Dim myTexte = Meldungen(DialogResult.Yes, Sub() mySetup.Abbrechen.PerformClick())
         Assert.Equal({"Installationsprotokoll ansehen?"}, myTexte)
         Assert.Null(gLogW.BaseStream)

@@ -48,13 +48,6 @@ Public Class SqlServerTests
         mServer = pServer
     End Sub
 
-    Private Function Setup_starten() As SetupKPPPT_Local.Setup
-        Registry_mit(OLEDBSchluessel, ODBCSchluessel)
-        Dim mySetup = SetupKPPPT_Local.My.MyProject.Forms.Setup
-        mySetup.Show()
-        Return mySetup
-    End Function
-
     ' Der Dialog der Datenbank, mit dem Server aus der Liste der Systemprüfung und der Musterdatenbank.
     Private Function Datenbank_anlegen(pAdminPasswort As String, pAntwort As DialogResult) As List(Of String)
         With SetupKPPPT_Local.My.MyProject.Forms
@@ -87,14 +80,14 @@ Public Class SqlServerTests
 
     <Fact>
     Public Sub Die_Systempruefung_findet_den_Server()
-        Dim mySetup = Setup_starten()
+        Dim mySetup = Setup_starten(OLEDBSchluessel, ODBCSchluessel)
         Assert.Equal({Environment.MachineName}, mySetup.LocalServers.Items.Cast(Of String))
         Assert.Contains("Es gibt erreichbare SQL Server auf Ihrem Computer: " & vbCrLf & vbCrLf & Environment.MachineName, mySetup.OfficePfad.Text)
     End Sub
 
     <Fact>
     Public Sub Die_Datenbank_wird_angelegt_und_auf_Nachfrage_ersetzt()
-        Dim mySetup = Setup_starten()
+        Dim mySetup = Setup_starten(OLEDBSchluessel, ODBCSchluessel)
         Assert.Empty(Datenbank_anlegen(SqlServerStandIn.Passwort, DialogResult.OK))
         Assert.True(File.Exists(Datei(".mdf")))
         Assert.True(File.Exists(Datei(".ldf")))
@@ -112,7 +105,7 @@ Public Class SqlServerTests
 
     <Fact>
     Public Sub Ein_falsches_Adminpasswort_legt_nichts_an()
-        Setup_starten()
+        Setup_starten(OLEDBSchluessel, ODBCSchluessel)
         Dim myTexte = Datenbank_anlegen("falsch", DialogResult.OK)
         Assert.Single(myTexte)
         Assert.Contains("nicht erreichbar", myTexte(0))
@@ -122,7 +115,7 @@ Public Class SqlServerTests
 
     <Fact>
     Public Sub Die_Deinstallation_entfernt_Anwendung_Datenbank_und_Login()
-        Dim mySetup = Setup_starten()
+        Dim mySetup = Setup_starten(OLEDBSchluessel, ODBCSchluessel)
         Datenbank_anlegen(SqlServerStandIn.Passwort, DialogResult.OK)
         Dim myZiel As String = Path.Combine(Ordner, "Programme_" & mDatenbank)
         Assert.Equal({"Die Anwendung KPPPT 6.06 wurde installiert."}, Anwendung_installieren(myZiel, ""))
@@ -150,9 +143,7 @@ Public Class SqlServerTests
 
     <Fact>
     Public Sub Ohne_das_Login_findet_die_Serversuche_keinen_Server()
-        Registry_mit(OLEDBSchluessel, ODBCSchluessel, gRegKeyPath)
-        SetupKPPPT_Local.My.MyProject.Forms.Setup.Show()
-        SetupKPPPT_Local.My.MyProject.Forms.Setup.Deinstallieren.PerformClick()
+        Setup_starten(OLEDBSchluessel, ODBCSchluessel, gRegKeyPath).Deinstallieren.PerformClick()
         Dim myFenster = SetupKPPPT_Local.My.MyProject.Forms.UnInstall
         myFenster.DBName.Text = mDatenbank
         myFenster.DBBenutzer.Text = mDatenbank & "_user"

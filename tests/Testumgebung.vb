@@ -7,30 +7,32 @@ Imports SetupKPPPT_Local
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Module Testumgebung
-    Public Stubs As String
-    Public ReadOnly Ordner As String = Vorbereiten()
+    Public ReadOnly Ordner As String
+    Public ReadOnly Stubs As String
     Public Const OLEDBSchluessel As String = "SOFTWARE\Microsoft\Microsoft OLE DB Driver for SQL Server\CurrentVersion"
     Public Const ODBCSchluessel As String = "SOFTWARE\Microsoft\Microsoft ODBC Driver 17 for SQL Server\CurrentVersion"
 
-    Private Function Vorbereiten() As String
-        Dim myOrdner As String = Path.Combine(Path.GetTempPath(), "KPPPTTests_" & Guid.NewGuid().ToString("N"))
-        System.IO.Directory.CreateDirectory(myOrdner)
-        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(myOrdner, "registry"))
-        Environment.SetEnvironmentVariable("Tmp", myOrdner)
-        Environment.SetEnvironmentVariable("PUBLIC", myOrdner)
-        Environment.SetEnvironmentVariable("ALLUSERSPROFILE", myOrdner)
-        Dim myStubs As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until System.IO.Directory.Exists(Path.Combine(myStubs.FullName, "stubs"))
-            myStubs = myStubs.Parent
+    ' Läuft vor dem ersten Zugriff auf ein Mitglied des Moduls, also vor jedem Registry-Zugriff der Tests.
+    Sub New()
+        Ordner = Path.Combine(Path.GetTempPath(), "KPPPTTests_" & Guid.NewGuid().ToString("N"))
+        System.IO.Directory.CreateDirectory(Ordner)
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Ordner, "registry"))
+        Environment.SetEnvironmentVariable("Tmp", Ordner)
+        Environment.SetEnvironmentVariable("PUBLIC", Ordner)
+        Environment.SetEnvironmentVariable("ALLUSERSPROFILE", Ordner)
+        Dim myWurzel As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until System.IO.Directory.Exists(Path.Combine(myWurzel.FullName, "stubs"))
+            myWurzel = myWurzel.Parent
         Loop
-        Stubs = Path.Combine(myStubs.FullName, "stubs")
+        Stubs = Path.Combine(myWurzel.FullName, "stubs")
         Environment.SetEnvironmentVariable("PATH", Stubs & ":" & Path.Combine(Stubs, "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
-        Return myOrdner
-    End Function
+    End Sub
 
-    ''' <summary>Leert die Test-Registry und setzt die genannten Schlüssel unter HKLM.</summary>
-    Public Sub Registry_mit(ParamArray pSchluessel As String())
-        If Ordner Is Nothing Then Exit Sub
+    ''' <summary>
+    ''' Leert die Test-Registry, setzt die genannten Schlüssel unter HKLM und startet das Setup
+    ''' (seine Standardinstanz) wie das Programm.
+    ''' </summary>
+    Public Function Setup_starten(ParamArray pSchluessel As String()) As Setup
         For Each myZweig In {OLEDBSchluessel, ODBCSchluessel, gRegKeyPath}
             Registry.LocalMachine.DeleteSubKeyTree(myZweig, False)
         Next
@@ -38,7 +40,9 @@ Public Module Testumgebung
         For Each mySchluessel In pSchluessel
             Registry.LocalMachine.CreateSubKey(mySchluessel).Close()
         Next
-    End Sub
+        SetupKPPPT_Local.My.MyProject.Forms.Setup.Show()
+        Return SetupKPPPT_Local.My.MyProject.Forms.Setup
+    End Function
 
     ''' <summary>Installiert die Anwendung über das geöffnete Setup; gibt die Meldungen zurück.</summary>
     Public Function Anwendung_installieren(pZiel As String, pExportpfad As String) As List(Of String)
