@@ -308,14 +308,19 @@ AlleVerknuepfungenAnlegenError:
                             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " wurde erfolgreich ersetzt.")
                         Catch eX2 As SqlException
                             MsgBox("Die Datenbank " & gSQLDBNAme & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
-                                   " Fehler: " & eX.Message.ToString)
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " konnte nicht ersetzt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
+                                   " Fehler: " & eX2.Message.ToString)
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message.ToString)
                             gFehler = gFehler + 1
                             myconn.Close()
                             myconn = Nothing
                             MeldungAnzeigenSQL("Datenbank erstellen abgebrochen.", 100)
                             Exit Sub
                         End Try
+                    Else
+                        myconn.Close()
+                        myconn = Nothing
+                        MeldungAnzeigenSQL("Datenbank erstellen abgebrochen.", 100)
+                        Exit Sub
                     End If
 
                 Case 3634
@@ -338,7 +343,7 @@ AlleVerknuepfungenAnlegenError:
                             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " wurde erfolgreich ersetzt.")
                         Catch eX2 As SqlException
                             MsgBox("Die Datenbank " & gSQLDBNAme & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
-                                   " Fehler: " & eX.Message.ToString)
+                                   " Fehler: " & eX2.Message.ToString)
                             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message.ToString)
                             gFehler = gFehler + 1
                             myconn.Close()
@@ -346,6 +351,11 @@ AlleVerknuepfungenAnlegenError:
                             MeldungAnzeigenSQL("Datenbank erstellen abgebrochen.", 100)
                             Exit Sub
                         End Try
+                    Else
+                        myconn.Close()
+                        myconn = Nothing
+                        MeldungAnzeigenSQL("Datenbank erstellen abgebrochen.", 100)
+                        Exit Sub
                     End If
 
                 Case Else
@@ -495,6 +505,7 @@ AlleVerknuepfungenAnlegenError:
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbankmodus auf Single User umstellen fehlgeschlagen. Fehler: " & Err.Number & " " & Err.Description)
             gFehler = gFehler + 1
             Err.Clear()
+            myconn.Close()
             UnInstall.Fortschritt.Value = 0
             UnInstall.Fortschritt.Visible = False
             Exit Sub
@@ -612,20 +623,20 @@ AlleVerknuepfungenAnlegenError:
         ' User - Rechte auf pPfad vergeben
         On Error Resume Next
 
-        Dim userAccountWorld As New Principal.SecurityIdentifier(Principal.WellKnownSidType.WorldSid, Nothing)
+        Dim userAccountUsers As New Principal.SecurityIdentifier(Principal.WellKnownSidType.BuiltinUsersSid, Nothing)
         Dim rule As New AccessControl.FileSystemAccessRule _
-            (userAccountWorld, AccessControl.FileSystemRights.FullControl, AccessControl.AccessControlType.Allow)
+            (userAccountUsers, AccessControl.FileSystemRights.Modify, AccessControl.AccessControlType.Allow)
 
         Dim verzeichnis As String = Left(pPfad, Len(pPfad) - 1)
         Dim security As New AccessControl.DirectorySecurity(verzeichnis, AccessControl.AccessControlSections.Group)
         security.AddAccessRule(rule)
         Directory.SetAccessControl(verzeichnis, security)
         If Err.Number <> 0 Then
-            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] KPPPT Auf " & verzeichnis & " konnte kein Vollzugriff gewährt werden. Fehler: " & Err.Number & " " & Err.Description)
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] KPPPT Auf " & verzeichnis & " konnte den Benutzern kein Änderungszugriff gewährt werden. Fehler: " & Err.Number & " " & Err.Description)
             gFehler = gFehler + 1
             Err.Clear()
         Else
-            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] KPPPT Auf " & verzeichnis & " wurde Vollzugriff gewährt.")
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] KPPPT Auf " & verzeichnis & " wurde den Benutzern Änderungszugriff gewährt.")
         End If
 
     End Sub
@@ -731,7 +742,7 @@ AlleVerknuepfungenAnlegenError:
                 Dim myVersion As String = dr.Item(3).ToString
                 If Len(myVersion) = 0 Then myVersion = "Version unbekannt"
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Server gefunden: " & myserver)
-                If myVersion.ToString.Contains("9.") Then
+                If myVersion.ToString.StartsWith("9.") Then
                     gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Server nicht zu Auswahlliste hinzugefügt: " & myserver)
                 Else
                     gAlleServer = gAlleServer & vbCrLf & myserver
@@ -913,6 +924,7 @@ AlleVerknuepfungenAnlegenError:
             If Err.Number <> 0 Then
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Programmordner konnte nicht gelöscht werden. Fehler: " & Err.Number & " " & Err.Description)
                 gFehler = gFehler + 1
+                Err.Clear()
             Else
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Programmordner wurde gelöscht.")
             End If
@@ -923,6 +935,7 @@ AlleVerknuepfungenAnlegenError:
             If Err.Number <> 0 Then
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Desktop-Verknüpfung konnte nicht gelöscht werden. Fehler: " & Err.Number & " " & Err.Description)
                 gFehler = gFehler + 1
+                Err.Clear()
             Else
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Desktop-Verknüpfung wurde gelöscht.")
             End If
@@ -932,6 +945,7 @@ AlleVerknuepfungenAnlegenError:
             If Err.Number <> 0 Then
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Startmenü-Verknüpfung konnte nicht gelöscht werden. Fehler: " & Err.Number & " " & Err.Description)
                 gFehler = gFehler + 1
+                Err.Clear()
             Else
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Startmenü-Verknüpfung wurde gelöscht.")
             End If
@@ -944,6 +958,7 @@ AlleVerknuepfungenAnlegenError:
         If Err.Number <> 0 Then
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Registry-Eintrag SOFTWARE\LORDAVEX\KPPPTSQL im Zweig LocalMachine konnte nicht gelöscht werden. Fehler: " & Err.Number & " " & Err.Description)
             gFehler = gFehler + 1
+            Err.Clear()
         Else
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Registry-Eintrag SOFTWARE\LORDAVEX\KPPPTSQL im Zweig LocalMachine wurde gelöscht.")
         End If

@@ -28,9 +28,9 @@ Public Class FrontendInstallieren
         Dim strKey As String                    ' Key zum Bearbeiten
         Dim strValue As String                  ' Value zum verarbeiten
         Dim strText As String
-        ' Errors never stop the run: every step continues after a failure. Only the registry step
-        ' checks Err, so a failure in any earlier line of this routine is counted and logged
-        ' there.
+        ' Errors never stop the run: every step continues after a failure. The registry step checks
+        ' Err, so a failure in any earlier line of this routine is counted and logged there; the
+        ' checks after the templates and after the INI file do the same for the lines before them.
         On Error Resume Next
 
         ' The error count restarts on each click, so the final message reflects only this run.
@@ -130,6 +130,11 @@ Public Class FrontendInstallieren
         For Each fi In aryFi
             DateiKopieren(strQuellPfad & "Vorlagen\", gInstallPfad, fi.Name)
         Next
+        If Err.Number <> 0 Then
+            gLogW.WriteLine("[" & Date.Now.ToString & "] " & "Vorlagen konnten nicht kopiert werden, Fehler: " & Err.Description)
+            gFehler = gFehler + 1
+            Err.Clear()
+        End If
 
 
         'Shell-Objekte anlegen
@@ -151,6 +156,12 @@ Public Class FrontendInstallieren
 
         MeldungAnzeigen("Ini-Datei anlegen...", 80)
         IniDateiSchreiben()
+
+        If Err.Number <> 0 Then
+            gLogW.WriteLine("[" & Date.Now.ToString & "] " & "INI-Datei konnte nicht angelegt werden, Fehler: " & Err.Description)
+            gFehler = gFehler + 1
+            Err.Clear()
+        End If
 
         MeldungAnzeigen("Fertig!", 100)
 

@@ -76,8 +76,8 @@ Public Class UnInstall
     Public Sub Felder_oeffnen()
         ' Runs on leaving the server box and on each selection change.
         If MeineServer.Text <> "" Then
-            txtUserID.Enabled = True
-            txtPwd.Enabled = True
+            txtUserID.Enabled = Not chkIntSec.Checked
+            txtPwd.Enabled = Not chkIntSec.Checked
             chkIntSec.Enabled = True
             Dim Context As String = FindInstance(MeineServer.Text)
             UnInstallDB.Enabled = True
@@ -117,8 +117,8 @@ Public Class UnInstall
         ' disabled until a server is chosen or typed.
         If MeineServer.Items.Count = 1 Then
             MeineServer.SelectedItem = MeineServer.Items(0)
-            txtUserID.Enabled = True
-            txtPwd.Enabled = True
+            txtUserID.Enabled = Not chkIntSec.Checked
+            txtPwd.Enabled = Not chkIntSec.Checked
             chkIntSec.Enabled = True
             UnInstallDB.Enabled = True
         Else

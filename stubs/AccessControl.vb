@@ -1,12 +1,13 @@
 ' Stand-in for the folder rights of System.Security.AccessControl, for which Mono throws
 ' PlatformNotSupportedException. Compiled into the setup only off Windows; RechteVergebenOrdner's
-' lines bind to these names in the setup's namespace. Only the members it uses: an allowed full
-' control rule becomes read, write and execute for everyone as Unix permissions (Mono.Posix).
+' lines bind to these names in the setup's namespace. Only the members it uses: an allowed modify
+' rule on the folder alone becomes Unix permissions (Mono.Posix) rwx for all with the sticky bit:
+' anyone may add files, but only their owner may delete or replace them.
 Imports Mono.Unix
 
 Namespace AccessControl
     Public Enum FileSystemRights
-        FullControl = &H1F01FF
+        Modify = &H301BF
     End Enum
 
     Public Enum AccessControlType
@@ -44,8 +45,9 @@ Public Class Directory
         ' The setup's paths are Windows paths: here a backslash separates folders too.
         Dim myOrdner As New UnixDirectoryInfo(pPfad.Replace("\"c, "/"c))
         For Each myRule In pSecurity.Rules
-            If myRule.Type = AccessControl.AccessControlType.Allow AndAlso myRule.Rights = AccessControl.FileSystemRights.FullControl Then
+            If myRule.Type = AccessControl.AccessControlType.Allow AndAlso myRule.Rights = AccessControl.FileSystemRights.Modify Then
                 myOrdner.FileAccessPermissions = myOrdner.FileAccessPermissions Or FileAccessPermissions.AllPermissions
+                myOrdner.FileSpecialAttributes = myOrdner.FileSpecialAttributes Or FileSpecialAttributes.Sticky
             End If
         Next
     End Sub

@@ -26,6 +26,8 @@ Public Class FrontendInstallierenTests
         Next
         Assert.True(System.IO.Directory.Exists(Path.Combine(myProgramm, "Kundenvorlagen", "Prüfungsfallebene")))
         Assert.True(System.IO.Directory.Exists(myExport))
+        ' Die Benutzer dürfen im Programmordner Dateien anlegen, aber die installierten nicht ersetzen.
+        Assert.True(New Mono.Unix.UnixDirectoryInfo(myProgramm).FileSpecialAttributes.HasFlag(Mono.Unix.FileSpecialAttributes.Sticky))
 
         Dim myKey = Registry.LocalMachine.OpenSubKey(gRegKeyPath)
         Assert.Equal(mZiel & "\KPPPTSQL\", myKey.GetValue("InstallLocation"))
@@ -43,6 +45,18 @@ Public Class FrontendInstallierenTests
                      myINI.WertLesen("Verbindungen", "VerbindungODBC1", "", 1024))
         Assert.Equal("Ffgfhn0#######", myINI.WertLesen("Verbindungen", "SQLPW1", "", 1024))
         Assert.True(SetupKPPPT_Local.My.MyProject.Forms.Setup.Deinstallieren.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub Fehlt_der_Vorlagenordner_meldet_die_Installation_Fehler()
+        Dim myVorlagen As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KPPPT606", "Vorlagen")
+        System.IO.Directory.Move(myVorlagen, myVorlagen & "_weg")
+        Try
+            Assert.Equal({"Die Installation der Anwendung KPPPT 6.06 ist fehlerhaft, bitte überprüfen Sie das " &
+                          "Installationsprotokoll, das beim Schließen des Setups angezeigt wird."}, Installieren(""))
+        Finally
+            System.IO.Directory.Move(myVorlagen & "_weg", myVorlagen)
+        End Try
     End Sub
 
     <Fact>

@@ -11,7 +11,8 @@ Public Class SqlServerStandIn
     Private ReadOnly mProzess As Process
 
     Public Sub New()
-        Dim myStart As New ProcessStartInfo("mono", """" & Path.Combine(Stubs, "bin", "SqlServer.exe") & """ --sa-password " & Passwort & " --data """ & Daten & """") With {
+        ' Eine Version mit "9." mitten in der Buildnummer: nur SQL Server 2005 (9.x) bleibt außen vor.
+        Dim myStart As New ProcessStartInfo("mono", """" & Path.Combine(Stubs, "bin", "SqlServer.exe") & """ --version 15.0.4249.2 --sa-password " & Passwort & " --data """ & Daten & """") With {
             .UseShellExecute = False, .RedirectStandardOutput = True}
         mProzess = Process.Start(myStart)
         Dim myBereit As New Threading.ManualResetEvent(False)
@@ -101,6 +102,11 @@ Public Class SqlServerTests
         Assert.Single(myTexte)
         Assert.StartsWith("Auf dem ausgewählten Server existiert bereits eine Datenbank mit dem Namen " & mDatenbank, myTexte(0))
         Assert.Matches("RESTORE DATABASE \[" & mDatenbank & "\] [^\n]*WITH REPLACE[^\n]* -> OK", mServer.Protokoll())
+
+        ' Abbrechen beim Ersetzen beendet den Vorgang, ohne die bestehende Datenbank zu ändern.
+        Assert.Single(Datenbank_anlegen(SqlServerStandIn.Passwort, DialogResult.Cancel))
+        Assert.True(SetupKPPPT_Local.My.MyProject.Forms.SQLAnbindung.Visible)
+        Assert.Equal(2, Split(Protokoll(), "Lizenz wird eingetragen").Length - 1)
     End Sub
 
     <Fact>

@@ -6,6 +6,7 @@
 ' statement and its outcome.
 '
 '   mono SqlServer.exe [--port 1433] --sa-password PW --data FOLDER [--instance MSSQLSERVER]
+'                      [--version 16.0.1000.6]
 '
 ' At start it writes the registry keys of an installed instance ("Instance Names\SQL" and the
 ' instance's Setup\SQLDataRoot = FOLDER) and creates FOLDER/DATA. A stand-in backup is a text file
@@ -15,7 +16,7 @@ Imports System.Net.Sockets
 Imports System.Threading
 
 Module SqlServer
-    Private Const Version As String = "16.0.1000.6"
+    Private Version As String = "16.0.1000.6"
     Private ReadOnly Server As String = Environment.MachineName
     Private Instanz As String = "MSSQLSERVER"
     Private Port As Integer = 1433
@@ -63,10 +64,11 @@ Module SqlServer
                 Case "--sa-password" : Logins("sa").Passwort = pArgs(i + 1)
                 Case "--data" : myDaten = Path.GetFullPath(pArgs(i + 1))
                 Case "--instance" : Instanz = pArgs(i + 1)
+                Case "--version" : Version = pArgs(i + 1)
             End Select
         Next
         If Logins("sa").Passwort Is Nothing OrElse myDaten Is Nothing Then
-            Console.Error.WriteLine("usage: SqlServer.exe [--port 1433] --sa-password PW --data FOLDER [--instance MSSQLSERVER]")
+            Console.Error.WriteLine("usage: SqlServer.exe [--port 1433] --sa-password PW --data FOLDER [--instance MSSQLSERVER] [--version 16.0.1000.6]")
             Return 2
         End If
         System.IO.Directory.CreateDirectory(Path.Combine(myDaten, "DATA"))
