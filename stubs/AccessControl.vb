@@ -46,8 +46,7 @@ Public Class Directory
         Dim myOrdner As New UnixDirectoryInfo(pPfad.Replace("\"c, "/"c))
         For Each myRule In pSecurity.Rules
             If myRule.Type = AccessControl.AccessControlType.Allow AndAlso myRule.Rights = AccessControl.FileSystemRights.Modify Then
-                myOrdner.FileAccessPermissions = myOrdner.FileAccessPermissions Or FileAccessPermissions.AllPermissions
-                myOrdner.FileSpecialAttributes = myOrdner.FileSpecialAttributes Or FileSpecialAttributes.Sticky
+                myOrdner.Protection = myOrdner.Protection Or Native.FilePermissions.ACCESSPERMS Or Native.FilePermissions.S_ISVTX
             End If
         Next
     End Sub
