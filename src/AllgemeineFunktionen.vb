@@ -18,7 +18,7 @@ Module AllgemeineFunktionen
     Public gLogFS As FileStream
     Public gLogW As StreamWriter
     Public gSQLUser As String
-    Public gSQLDBNAme As String
+    Public gSQLDBName As String
     Public gSQLPasswort As String
     Public gExportPfad As String
     Public gInstallPfad As String
@@ -117,19 +117,19 @@ Module AllgemeineFunktionen
     Public Sub IniDateiSchreiben()
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Erstelle INI-Datei KPPPT.ini in Ordner " & gInstallPfad & "...")
         ' ini-Datei erstellen 
-        Dim myINDI As New INIDatei(gInstallPfad & "KPPPT.ini")
-        myINDI.WertSchreiben(gProgrammkuerzel, "SQLServer", gSQLDBNAme)
-        myINDI.WertSchreiben(gProgrammkuerzel, "ExportPfad", gExportPfad)
-        myINDI.WertSchreiben(gProgrammkuerzel, "Resize", "False")
-        myINDI.WertSchreiben(gProgrammkuerzel, "Zoomschriftgroesse", "9")
-        myINDI.WertSchreiben(gProgrammkuerzel, "VersionFuerUpdate", gVersion)
-        myINDI.WertSchreiben("Verbindungen", "DBName1", gSQLDBNAme)
-        myINDI.WertSchreiben("Verbindungen", "VerbindungOLEDB1", "Provider=MSOLEDBSQL;Persist Security Info=True;User ID=" & gSQLUser & ";Initial Catalog=" & gSQLDBNAme & ";Data Source=" & gServermitPort & ";Current Language=German")
-        myINDI.WertSchreiben("Verbindungen", "VerbindungODBC1", "ODBC;DRIVER={ODBC Driver 17 for SQL Server};SERVER=" & gServermitPort & ";DATABASE=" & gSQLDBNAme & ";UID=" & gSQLUser & ";REGIONAL=NO")
-        myINDI.WertSchreiben("Verbindungen", "SQLDBName1", gSQLDBNAme)
-        myINDI.WertSchreiben("Verbindungen", "SQLServer1", gServermitPort)
-        myINDI.WertSchreiben("Verbindungen", "SQLPW1", fVS(gSQLPasswort) & "#######")
-        myINDI.WertSchreiben("Verbindungen", "Freigegeben1", "wahr")
+        Dim myIni As New INIDatei(gInstallPfad & "KPPPT.ini")
+        myIni.WertSchreiben(gProgrammkuerzel, "SQLServer", gSQLDBName)
+        myIni.WertSchreiben(gProgrammkuerzel, "ExportPfad", gExportPfad)
+        myIni.WertSchreiben(gProgrammkuerzel, "Resize", "False")
+        myIni.WertSchreiben(gProgrammkuerzel, "Zoomschriftgroesse", "9")
+        myIni.WertSchreiben(gProgrammkuerzel, "VersionFuerUpdate", gVersion)
+        myIni.WertSchreiben("Verbindungen", "DBName1", gSQLDBName)
+        myIni.WertSchreiben("Verbindungen", "VerbindungOLEDB1", "Provider=MSOLEDBSQL;Persist Security Info=True;User ID=" & gSQLUser & ";Initial Catalog=" & gSQLDBName & ";Data Source=" & gServermitPort & ";Current Language=German")
+        myIni.WertSchreiben("Verbindungen", "VerbindungODBC1", "ODBC;DRIVER={ODBC Driver 17 for SQL Server};SERVER=" & gServermitPort & ";DATABASE=" & gSQLDBName & ";UID=" & gSQLUser & ";REGIONAL=NO")
+        myIni.WertSchreiben("Verbindungen", "SQLDBName1", gSQLDBName)
+        myIni.WertSchreiben("Verbindungen", "SQLServer1", gServermitPort)
+        myIni.WertSchreiben("Verbindungen", "SQLPW1", fVS(gSQLPasswort) & "#######")
+        myIni.WertSchreiben("Verbindungen", "Freigegeben1", "wahr")
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] INI-Datei erstellt.")
     End Sub
 
@@ -144,7 +144,7 @@ Module AllgemeineFunktionen
         '                   Startmenu : Verknüpfung wird in Startmenü aller Benutzer angelegt
         '===================================================================
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(gRegKeyPath)
-        Dim Reward2 As Integer = 0
+        Dim myReturn As Integer = 0
 
         On Error GoTo AlleVerknuepfungenAnlegenError
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Frontendsuche...")
@@ -152,9 +152,9 @@ Module AllgemeineFunktionen
         Dim myTarget As String = gInstallPfad & "KPPPT.accde"
 
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] " & pWas & "-Verknüpfung anlegen...")
-        Dim myWSH As Object
+        Dim myStdRegProv As Object
         Dim myShellLnk As Object
-        myWSH = GetObject("winmgmts:{impersonationLevel=impersonate}!\\.\root\default:StdRegProv")
+        myStdRegProv = GetObject("winmgmts:{impersonationLevel=impersonate}!\\.\root\default:StdRegProv")
         myShellLnk = CreateObject("WScript.Shell")
         Dim myPath As String
         Select Case pWas
@@ -174,19 +174,19 @@ Module AllgemeineFunktionen
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] " & pWas & "-Verknüpfung wurde angelegt.")
 
         'RegistryEintragen
-        myWSH.SetStringValue(HKEY_LOCAL_MACHINE, gRegKeyPath, pWas & "Link", myPath & "\KPP Prüfungstool SQL.lnk")
+        myStdRegProv.SetStringValue(HKEY_LOCAL_MACHINE, gRegKeyPath, pWas & "Link", myPath & "\KPP Prüfungstool SQL.lnk")
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Eintrag in Registry für " & pWas & "Link: " & reg.GetValue(pWas & "Link"))
         Desktop_aktualisieren.WinApi.RefreshDesktop()
 
         Exit Function
 Ende:
-        VerknuepfungenAnlegen = Reward2
+        VerknuepfungenAnlegen = myReturn
         Exit Function
 
 AlleVerknuepfungenAnlegenError:
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] " & pWas & "-Verknüpfung konnte nicht angelegt werden, Fehler: " & Err.Number & " " & Err.Description)
         gFehler = gFehler + 1
-        Reward2 = 2
+        myReturn = 2
         GoTo Ende
     End Function
 
@@ -208,7 +208,7 @@ AlleVerknuepfungenAnlegenError:
         Dim myconn As New System.Data.SqlClient.SqlConnection
         Dim mycmd As New SqlClient.SqlCommand
         gSQLUser = SQLAnbindung.DBBenutzer.Text
-        gSQLDBNAme = SQLAnbindung.DBName.Text
+        gSQLDBName = SQLAnbindung.DBName.Text
         gSQLPasswort = SQLAnbindung.DBPasswort.Text
 
 
@@ -288,28 +288,28 @@ AlleVerknuepfungenAnlegenError:
             Err.Clear()
         End Try
 
-        MeldungAnzeigenSQL("Datenbank " & gSQLDBNAme & " anlegen...", 60)
-        gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " wird angelegt...")
+        MeldungAnzeigenSQL("Datenbank " & gSQLDBName & " anlegen...", 60)
+        gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " wird angelegt...")
         Try
-            mycmd.CommandText = "RESTORE DATABASE [" & Replace(gSQLDBNAme, "]", "]]") & "] FROM DISK = '" & Replace(myBakDatei, "'", "''") & "' WITH  Move 'KPPPT' TO '" & Replace(myDatenPfad & gSQLDBNAme, "'", "''") & ".mdf',  Move 'KPPPT_log' TO '" & Replace(myLogfilePfad & gSQLDBNAme, "'", "''") & ".ldf'"
+            mycmd.CommandText = "RESTORE DATABASE [" & Replace(gSQLDBName, "]", "]]") & "] FROM DISK = '" & Replace(myBakDatei, "'", "''") & "' WITH  Move 'KPPPT' TO '" & Replace(myDatenPfad & gSQLDBName, "'", "''") & ".mdf',  Move 'KPPPT_log' TO '" & Replace(myLogfilePfad & gSQLDBName, "'", "''") & ".ldf'"
             mycmd.ExecuteNonQuery()
-            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " wurde erfolgreich angelegt.")
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " wurde erfolgreich angelegt.")
         Catch eX As SqlException
             ' Specific exception handler. 
             Select Case eX.Number
                 Case 3159
-                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
-                    If MsgBox("Auf dem ausgewählten Server existiert bereits eine Datenbank mit dem Namen " & gSQLDBNAme & ". Wollen Sie diese Datenbank überschreiben? " &
+                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
+                    If MsgBox("Auf dem ausgewählten Server existiert bereits eine Datenbank mit dem Namen " & gSQLDBName & ". Wollen Sie diese Datenbank überschreiben? " &
                           "Alle Daten in der bestehenden Datenbank werden gelöscht!", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                         Try
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " wird ersetzt...")
-                            mycmd.CommandText = "RESTORE DATABASE [" & Replace(gSQLDBNAme, "]", "]]") & "] FROM DISK = '" & Replace(myBakDatei, "'", "''") & "' WITH REPLACE,  Move 'KPPPT' TO '" & Replace(myDatenPfad & gSQLDBNAme, "'", "''") & ".mdf',  Move 'KPPPT_log' TO '" & Replace(myLogfilePfad & gSQLDBNAme, "'", "''") & ".ldf'"
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " wird ersetzt...")
+                            mycmd.CommandText = "RESTORE DATABASE [" & Replace(gSQLDBName, "]", "]]") & "] FROM DISK = '" & Replace(myBakDatei, "'", "''") & "' WITH REPLACE,  Move 'KPPPT' TO '" & Replace(myDatenPfad & gSQLDBName, "'", "''") & ".mdf',  Move 'KPPPT_log' TO '" & Replace(myLogfilePfad & gSQLDBName, "'", "''") & ".ldf'"
                             mycmd.ExecuteNonQuery()
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " wurde erfolgreich ersetzt.")
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " wurde erfolgreich ersetzt.")
                         Catch eX2 As SqlException
-                            MsgBox("Die Datenbank " & gSQLDBNAme & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
+                            MsgBox("Die Datenbank " & gSQLDBName & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
                                    " Fehler: " & eX2.Message.ToString)
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message.ToString)
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message.ToString)
                             gFehler = gFehler + 1
                             myconn.Close()
                             myconn = Nothing
@@ -324,7 +324,7 @@ AlleVerknuepfungenAnlegenError:
                     End If
 
                 Case 3634
-                    MsgBox("Die Datenbank " & gSQLDBNAme & " konnte nicht angelegt werden, da die Backup-Datei auf einem für den SQL Server nicht vertrauenwürdigen Pfad liegt. " &
+                    MsgBox("Die Datenbank " & gSQLDBName & " konnte nicht angelegt werden, da die Backup-Datei auf einem für den SQL Server nicht vertrauenwürdigen Pfad liegt. " &
                               " Fehler: " & eX.Message.ToString)
                     gFehler = gFehler + 1
                     myconn.Close()
@@ -333,18 +333,18 @@ AlleVerknuepfungenAnlegenError:
                     Exit Sub
 
                 Case 3154
-                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
-                    If MsgBox("Auf dem ausgewählten Server existiert bereits eine Datenbank mit dem Namen " & gSQLDBNAme & ". Der Sicherungssatz, den Sie installieren wollen, stammt nicht von dieser Datenbank." & vbCrLf & vbCrLf &
+                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
+                    If MsgBox("Auf dem ausgewählten Server existiert bereits eine Datenbank mit dem Namen " & gSQLDBName & ". Der Sicherungssatz, den Sie installieren wollen, stammt nicht von dieser Datenbank." & vbCrLf & vbCrLf &
                           "Wollen Sie diese Datenbank überschreiben? Alle Daten in der bestehenden Datenbank werden gelöscht!", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                         Try
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " wird ersetzt...")
-                            mycmd.CommandText = "RESTORE DATABASE [" & Replace(gSQLDBNAme, "]", "]]") & "] FROM DISK = '" & Replace(myBakDatei, "'", "''") & "' WITH REPLACE,  Move 'KPPPT' TO '" & Replace(myDatenPfad & gSQLDBNAme, "'", "''") & ".mdf',  Move 'KPPPT_log' TO '" & Replace(myLogfilePfad & gSQLDBNAme, "'", "''") & ".ldf'"
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " wird ersetzt...")
+                            mycmd.CommandText = "RESTORE DATABASE [" & Replace(gSQLDBName, "]", "]]") & "] FROM DISK = '" & Replace(myBakDatei, "'", "''") & "' WITH REPLACE,  Move 'KPPPT' TO '" & Replace(myDatenPfad & gSQLDBName, "'", "''") & ".mdf',  Move 'KPPPT_log' TO '" & Replace(myLogfilePfad & gSQLDBName, "'", "''") & ".ldf'"
                             mycmd.ExecuteNonQuery()
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " wurde erfolgreich ersetzt.")
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " wurde erfolgreich ersetzt.")
                         Catch eX2 As SqlException
-                            MsgBox("Die Datenbank " & gSQLDBNAme & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
+                            MsgBox("Die Datenbank " & gSQLDBName & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
                                    " Fehler: " & eX2.Message.ToString)
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message.ToString)
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message.ToString)
                             gFehler = gFehler + 1
                             myconn.Close()
                             myconn = Nothing
@@ -359,9 +359,9 @@ AlleVerknuepfungenAnlegenError:
                     End If
 
                 Case Else
-                    MsgBox("Die Datenbank " & gSQLDBNAme & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
+                    MsgBox("Die Datenbank " & gSQLDBName & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
                               " Fehler: " & eX.Message.ToString)
-                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBNAme & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
+                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
                     gFehler = gFehler + 1
                     myconn.Close()
                     myconn = Nothing
@@ -375,7 +375,7 @@ AlleVerknuepfungenAnlegenError:
         'Standarddatenbank festlegen
         MeldungAnzeigenSQL("StandardDB festlegen...", 70)
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Standarddatenbank für KPPPT-Benutzer wird angelegt...")
-        mycmd.CommandText = "EXEC sys.sp_defaultdb '" & Replace(gSQLUser, "'", "''") & "', '" & Replace(gSQLDBNAme, "'", "''") & "'"
+        mycmd.CommandText = "EXEC sys.sp_defaultdb '" & Replace(gSQLUser, "'", "''") & "', '" & Replace(gSQLDBName, "'", "''") & "'"
         Try
             mycmd.ExecuteNonQuery()
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Standarddatenbank für KPPPT-Benutzer wurde erfolgreich angelegt.")
@@ -387,7 +387,7 @@ AlleVerknuepfungenAnlegenError:
         myconn.Close()
 
         MeldungAnzeigenSQL("Besitz übernehmen...", 80)
-        mySQLConn = mySQLConn & ";Initial Catalog=" & gSQLDBNAme
+        mySQLConn = mySQLConn & ";Initial Catalog=" & gSQLDBName
         myconn.ConnectionString = mySQLConn
         myconn.Open()
         mycmd.Connection = myconn
@@ -499,7 +499,7 @@ AlleVerknuepfungenAnlegenError:
         mycmd.Connection = myconn
         mycmd.CommandType = CommandType.Text
         'Datenbank auf SingleUserMode umstellen.
-        mycmd.CommandText = "ALTER DATABASE [" & Replace(gSQLDBNAme, "]", "]]") & "] SET SINGLE_USER WITH ROLLBACK IMMEDIATE"
+        mycmd.CommandText = "ALTER DATABASE [" & Replace(gSQLDBName, "]", "]]") & "] SET SINGLE_USER WITH ROLLBACK IMMEDIATE"
         mycmd.ExecuteNonQuery()
         If Err.Number <> 0 Then
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbankmodus auf Single User umstellen fehlgeschlagen. Fehler: " & Err.Number & " " & Err.Description)
@@ -514,7 +514,7 @@ AlleVerknuepfungenAnlegenError:
         End If
 
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank löschen...")
-        mycmd.CommandText = "DROP DATABASE [" & Replace(gSQLDBNAme, "]", "]]") & "]"
+        mycmd.CommandText = "DROP DATABASE [" & Replace(gSQLDBName, "]", "]]") & "]"
         mycmd.ExecuteNonQuery()
         If Err.Number <> 0 Then
             MsgBox("Die Datenbank konnte nicht gelöscht werden. Grund: " & Err.Number & " " & Err.Description)
@@ -584,10 +584,10 @@ AlleVerknuepfungenAnlegenError:
         '                   pDatei  : Vollständiger Dateiname mit Erweiterung
         '========================================================================================================================================
         On Error Resume Next
-        Dim mySatz As String
+        Dim myZiel As String
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Kopiere Datei " & pWoher & pDatei & " nach " & pWohin & pDatei & "...")
-        mySatz = pWohin & pDatei
-        File.Copy(Trim(pWoher & pDatei), Trim(mySatz), True)
+        myZiel = pWohin & pDatei
+        File.Copy(Trim(pWoher & pDatei), Trim(myZiel), True)
         If Err.Number <> 0 Then
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Fehler beim Kopieren von Datei " & pDatei & " Fehler: " & Err.Number & " " & Err.Description)
             gFehler = gFehler + 1
@@ -595,7 +595,7 @@ AlleVerknuepfungenAnlegenError:
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Kopiere Datei " & pDatei & " abgeschlossen.")
         End If
         Err.Clear()
-        RemoveWriteProtection(Trim(mySatz))
+        RemoveWriteProtection(Trim(myZiel))
     End Sub
 
     Public Sub PruefeOrdner(pPfad As String, pOrdnerArt As String)
@@ -787,9 +787,9 @@ AlleVerknuepfungenAnlegenError:
 
 
     Public Function FindInstance(pServer As String) As String
-        Dim PosslashS As Integer = InStr(1, pServer, "\")
-        If PosslashS Then
-            Return Mid(pServer, PosslashS + 1, Len(pServer) - 1)
+        Dim myPosBackslash As Integer = InStr(1, pServer, "\")
+        If myPosBackslash Then
+            Return Mid(pServer, myPosBackslash + 1, Len(pServer) - 1)
         Else
             Return "MSSQLSERVER"
         End If

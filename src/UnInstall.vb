@@ -19,7 +19,7 @@ Public Class UnInstall
 
     Private Sub UnInstallDB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UnInstallDB.Click
         If Not Eingabe_ok() Then Exit Sub
-        gSQLDBNAme = DBName.Text
+        gSQLDBName = DBName.Text
         gSQLUser = DBBenutzer.Text
         gSQLPasswort = DBPasswort.Text
         ' Credentials are checked only without integrated security; with it checked, the boxes'
@@ -106,7 +106,7 @@ Public Class UnInstall
     Private Sub Suche_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Suche.Click
         If Not Eingabe_ok() Then Exit Sub
 
-        gSQLDBNAme = DBName.Text
+        gSQLDBName = DBName.Text
         gSQLUser = DBBenutzer.Text
         gSQLPasswort = DBPasswort.Text
         ' Cleared first so that the count below reflects only this search.

@@ -7,7 +7,7 @@ Public Class FrontendInstallierenTests
 
     ' Die Anwendung wird nach der Datenbank installiert, deren Angaben DB_Anhaengen_SQL hinterlässt.
     Private Function Installieren(pExportpfad As String) As List(Of String)
-        gSQLDBNAme = "KPPDB"
+        gSQLDBName = "KPPDB"
         gSQLUser = "kppuser"
         gSQLPasswort = "Geheim1"
         gServermitPort = "localhost,1433"
