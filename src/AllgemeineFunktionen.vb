@@ -164,7 +164,7 @@ Module AllgemeineFunktionen
             Case "UserStartmenu" : myPath = myShellLnk.SpecialFolders("Startmenu").ToString
             Case Else : myPath = ""
         End Select
-        Dim myDestinationShortcut As Object = myShellLnk.CreateShortcut(myPath & "\KPP Prüfungstool SQL.lnk")
+        Dim myDestinationShortcut As Object = myShellLnk.CreateShortcut(myPath & "\" & gLinkName & ".lnk")
         myDestinationShortcut.TargetPath = myTarget
         myDestinationShortcut.WindowStyle = 3 'Als Maximiert starten
         myDestinationShortcut.IconLocation = gInstallPfad & "KPPPT.ico"
@@ -174,7 +174,7 @@ Module AllgemeineFunktionen
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] " & pWas & "-Verknüpfung wurde angelegt.")
 
         'RegistryEintragen
-        myStdRegProv.SetStringValue(HKEY_LOCAL_MACHINE, gRegKeyPath, pWas & "Link", myPath & "\KPP Prüfungstool SQL.lnk")
+        myStdRegProv.SetStringValue(HKEY_LOCAL_MACHINE, gRegKeyPath, pWas & "Link", myPath & "\" & gLinkName & ".lnk")
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Eintrag in Registry für " & pWas & "Link: " & reg.GetValue(pWas & "Link"))
         Desktop_aktualisieren.WinApi.RefreshDesktop()
 
@@ -298,7 +298,7 @@ AlleVerknuepfungenAnlegenError:
             ' Specific exception handler. 
             Select Case eX.Number
                 Case 3159
-                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
+                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message)
                     If MsgBox("Auf dem ausgewählten Server existiert bereits eine Datenbank mit dem Namen " & gSQLDBName & ". Wollen Sie diese Datenbank überschreiben? " &
                           "Alle Daten in der bestehenden Datenbank werden gelöscht!", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                         Try
@@ -308,8 +308,8 @@ AlleVerknuepfungenAnlegenError:
                             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " wurde erfolgreich ersetzt.")
                         Catch eX2 As SqlException
                             MsgBox("Die Datenbank " & gSQLDBName & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
-                                   " Fehler: " & eX2.Message.ToString)
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message.ToString)
+                                   " Fehler: " & eX2.Message)
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message)
                             gFehler = gFehler + 1
                             myconn.Close()
                             myconn = Nothing
@@ -325,7 +325,7 @@ AlleVerknuepfungenAnlegenError:
 
                 Case 3634
                     MsgBox("Die Datenbank " & gSQLDBName & " konnte nicht angelegt werden, da die Backup-Datei auf einem für den SQL Server nicht vertrauenwürdigen Pfad liegt. " &
-                              " Fehler: " & eX.Message.ToString)
+                              " Fehler: " & eX.Message)
                     gFehler = gFehler + 1
                     myconn.Close()
                     myconn = Nothing
@@ -333,7 +333,7 @@ AlleVerknuepfungenAnlegenError:
                     Exit Sub
 
                 Case 3154
-                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
+                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message)
                     If MsgBox("Auf dem ausgewählten Server existiert bereits eine Datenbank mit dem Namen " & gSQLDBName & ". Der Sicherungssatz, den Sie installieren wollen, stammt nicht von dieser Datenbank." & vbCrLf & vbCrLf &
                           "Wollen Sie diese Datenbank überschreiben? Alle Daten in der bestehenden Datenbank werden gelöscht!", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                         Try
@@ -343,8 +343,8 @@ AlleVerknuepfungenAnlegenError:
                             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " wurde erfolgreich ersetzt.")
                         Catch eX2 As SqlException
                             MsgBox("Die Datenbank " & gSQLDBName & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
-                                   " Fehler: " & eX2.Message.ToString)
-                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message.ToString)
+                                   " Fehler: " & eX2.Message)
+                            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht ersetzt werden. Fehler: " & eX2.ErrorCode.ToString & " " & eX2.Message)
                             gFehler = gFehler + 1
                             myconn.Close()
                             myconn = Nothing
@@ -360,8 +360,8 @@ AlleVerknuepfungenAnlegenError:
 
                 Case Else
                     MsgBox("Die Datenbank " & gSQLDBName & " konnte aufgrund Fehlers nicht angelegt werden, bitte kontrollieren Sie das Installationsprotokoll. " &
-                              " Fehler: " & eX.Message.ToString)
-                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message.ToString)
+                              " Fehler: " & eX.Message)
+                    gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datenbank " & gSQLDBName & " konnte nicht angelegt werden. Fehler: " & eX.ErrorCode.ToString & " " & eX.Message)
                     gFehler = gFehler + 1
                     myconn.Close()
                     myconn = Nothing
@@ -553,7 +553,7 @@ AlleVerknuepfungenAnlegenError:
         If File.Exists(sFile) = False Then
             ret = False
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Datei " & sFile & " existiert nicht")
-            Exit Function
+            Return ret
         End If
 
         Dim oFileInfo As New FileInfo(sFile)
@@ -675,7 +675,6 @@ AlleVerknuepfungenAnlegenError:
         End If
         If myReturn = "" Then
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Auslesen " & pWas & " SQL Server aus Registry 64 Bit...")
-            RegPath = "SOFTWARE\Microsoft\Microsoft SQL Server\Instance Names\SQL"
             myReg64 = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, RegistryView.Registry64)
             reg = myReg64.OpenSubKey(RegPath)
             If Not reg Is Nothing Then
@@ -708,13 +707,10 @@ AlleVerknuepfungenAnlegenError:
 
 
     Public Sub FindSQLserversmitDatenbank()
-        Dim myC As Integer = 0
-
         For Each eintrag In Setup.LocalServers.Items
             If ProgrammDBVorhanden(eintrag.ToString) Then
                 UnInstall.MeineServer.Items.Add(eintrag.ToString)
             End If
-            myC = myC + 1
         Next
         UnInstall.Text = "Verfügbare SQL-Server mit KPPPT-Datenbanken"
         Application.DoEvents()
@@ -726,12 +722,11 @@ AlleVerknuepfungenAnlegenError:
         gAlleServer = ""
         SQLAnbindung.Cursor = Cursors.WaitCursor
         SQLAnbindung.InstallDB.Enabled = False
-        Dim myServername As String = My.Computer.Name.ToString
+        Dim myServername As String = My.Computer.Name
         SQLAnbindung.Text = "Suche SQL-Server, bitte warten..."
         Application.DoEvents()
         Dim myserver As String
         Dim dt As DataTable
-        SQLInst1 = SqlDataSourceEnumerator.Instance
         dt = SQLInst1.GetDataSources
         For Each dr As DataRow In dt.Rows
             If myServername = dr.Item(0).ToString Then
@@ -742,7 +737,7 @@ AlleVerknuepfungenAnlegenError:
                 Dim myVersion As String = dr.Item(3).ToString
                 If Len(myVersion) = 0 Then myVersion = "Version unbekannt"
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Server gefunden: " & myserver)
-                If myVersion.ToString.StartsWith("9.") Then
+                If myVersion.StartsWith("9.") Then
                     gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Server nicht zu Auswahlliste hinzugefügt: " & myserver)
                 Else
                     gAlleServer = gAlleServer & vbCrLf & myserver
@@ -754,8 +749,7 @@ AlleVerknuepfungenAnlegenError:
             End If
         Next
         SQLInst1 = Nothing
-        Dim myServer1 = gAlleServer
-        If myServer1 <> "" Then
+        If gAlleServer <> "" Then
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Erreichbare Microsoft SQL Server gefunden:" & gAlleServer)
         Else
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Keine erreichbaren Microsoft SQL Server gefunden")
@@ -763,7 +757,7 @@ AlleVerknuepfungenAnlegenError:
         SQLAnbindung.Text = "Auf welchem SQL Server soll die Datenbank installiert werden?"
         SQLAnbindung.Cursor = Cursors.Default
         Application.DoEvents()
-        Return myServer1
+        Return gAlleServer
     End Function
 
 
@@ -804,8 +798,6 @@ AlleVerknuepfungenAnlegenError:
 
         Setup.Enabled = False
 
-        Dim SourcePath As String = New System.IO.FileInfo(Application.ExecutablePath).DirectoryName & "\"
-
         If Server_Vorhanden() <> "" Then
             Setup.OfficePfad.Text = "Es gibt erreichbare SQL Server auf Ihrem Computer: " & vbCrLf & gAlleServer & vbCrLf & vbCrLf &
                 "Wenn Sie KPPPT auf einem dieser Server installieren wollen," & vbCrLf &
@@ -820,9 +812,9 @@ AlleVerknuepfungenAnlegenError:
         Setup.MSSQLOLEDB.Enabled = MSOLEDBSQLNichtInstalliert()
         Setup.MSSQLODBC.Enabled = MSODBCSQLNichtInstalliert()
 
-        Dim myIniFile As String = New System.IO.FileInfo(Application.ExecutablePath).DirectoryName & "\KPPPT606\INSTALL.INI"
+        Dim myIniFile As String = New System.IO.FileInfo(Application.ExecutablePath).DirectoryName & gInstallationsOrdner & "INSTALL.INI"
         If System.IO.File.Exists(myIniFile) Then
-            myINIDatei = New INIDatei(New System.IO.FileInfo(Application.ExecutablePath).DirectoryName & "\KPPPT606\INSTALL.INI")
+            myINIDatei = New INIDatei(myIniFile)
         Else
             gOhneInstallIni = True
         End If
