@@ -11,10 +11,7 @@ Friend Module Desktop_aktualisieren
 
 
         Private Enum Flags As Integer
-            ''' <summary>
-            ''' Equal to &amp;H8000000.
-            ''' </summary>
-            SHCNE_ASSOCCHANGED = 134217728
+            SHCNE_ASSOCCHANGED = &H8000000
             SHCNF_IDLIST = 0
         End Enum
     End Class

@@ -22,10 +22,9 @@ Public Class FrontendInstallieren
 
 
         Dim strQuellPfad As String              ' Installationsquellpfad
-        Dim strQuellPfadDrucker As String       ' Installationsverzeichnis Drucker
+        Dim strQuellPfadLogos As String         ' Installationsverzeichnis Logos
         Dim objStdRegProv As Object                ' Registrywrapper
         Dim strZielComputer As String           ' Zielcomputer
-        Dim strKey As String                    ' Key zum Bearbeiten
         Dim strValue As String                  ' Value zum verarbeiten
         Dim strText As String
         ' Errors never stop the run: every step continues after a failure. The registry step checks
@@ -43,8 +42,8 @@ Public Class FrontendInstallieren
         gLogW.WriteLine(Constants.vbCrLf & "[" & Date.Now.ToString & "] " & "KPPPT-Frontendinstallation...")
 
         ' Sources are read from the KPPPT606 folder beside the running setup executable.
-        strQuellPfad = New IO.FileInfo(Application.ExecutablePath).DirectoryName & "\KPPPT606\"
-        strQuellPfadDrucker = strQuellPfad & "Logos\"
+        strQuellPfad = New IO.FileInfo(Application.ExecutablePath).DirectoryName & gInstallationsOrdner
+        strQuellPfadLogos = strQuellPfad & "Logos\"
 
         strZielComputer = "." 'Lokaler PC
 
@@ -56,11 +55,9 @@ Public Class FrontendInstallieren
         ' before the fixed subfolder, e.g. "C:\Programme" becomes "C:\Programme\KPPPTSQL\", as the
         ' label beside the box shows.
         If Microsoft.VisualBasic.Right(gInstallPfad, 1) <> "\" Then gInstallPfad = gInstallPfad & "\"
-        gInstallPfad = gInstallPfad & "KPPPTSQL\"
+        gInstallPfad = gInstallPfad & gProgrammordner
 
-        Dim strInstallOberPfad As String = gInstallPfad & "KPPPT.accde"
-
-        strText = Exportpfad.Text.ToString
+        strText = Exportpfad.Text
         ' An empty export path stays empty. Then no export folder is created, and gExportPfad is
         ' stored empty.
         If strText <> "" Then
@@ -77,15 +74,14 @@ Public Class FrontendInstallieren
         MeldungAnzeigen("Lege KPPPT-Registry-Objekte an...", 10)
         gLogW.WriteLine("[" & Date.Now.ToString & "] " & "KPPPT-Registry-Objekte anlegen...")
 
-        ' The key is written through WMI StdRegProv on the local machine ("."). &H80000002 is
-        ' HKEY_LOCAL_MACHINE.
+        ' The key is written through WMI StdRegProv on the local machine (".").
         objStdRegProv = GetObject("winmgmts:{impersonationLevel=impersonate}!\\" & _
                                 strZielComputer & "\root\default:StdRegProv")
 
         MeldungAnzeigen("Installationskey anlegen...", 20)
-        objStdRegProv.CreateKey(&H80000002, "SOFTWARE\LORDAVEX\KPPPTSQL")
+        objStdRegProv.CreateKey(HKEY_LOCAL_MACHINE, gRegKeyPath)
 
-        objStdRegProv.SetStringValue(&H80000002, "SOFTWARE\LORDAVEX\KPPPTSQL", strValue, gInstallPfad)
+        objStdRegProv.SetStringValue(HKEY_LOCAL_MACHINE, gRegKeyPath, strValue, gInstallPfad)
 
         ' Err still holds the last error from this routine. It is cleared here so that later steps
         ' start clean.
@@ -118,8 +114,8 @@ Public Class FrontendInstallieren
         PruefeOrdner(gInstallPfad & "Kundenvorlagen\Prüfungsebene\", "Kundenvorlagen")
         PruefeOrdner(gInstallPfad & "Kundenvorlagen\Prüfungsfallebene\", "Kundenvorlagen")
 
-        DateiKopieren(strQuellPfadDrucker, gInstallPfad, "LogoPT.bmp")
-        DateiKopieren(strQuellPfadDrucker, gInstallPfad, "AktivPT.bmp")
+        DateiKopieren(strQuellPfadLogos, gInstallPfad, "LogoPT.bmp")
+        DateiKopieren(strQuellPfadLogos, gInstallPfad, "AktivPT.bmp")
 
         'Alle Dateien aus Ordner kopieren
         Dim di As New IO.DirectoryInfo(strQuellPfad & "Vorlagen\")

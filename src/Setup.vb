@@ -1,6 +1,5 @@
 Public Class Setup
     Dim strSetupPfad As String = New System.IO.FileInfo(Application.ExecutablePath).DirectoryName & "\"
-    Dim strSetup As String
 
     Private Sub Frontend_Installation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Frontend_Installation.Click
         FrontendInstallieren.Show()

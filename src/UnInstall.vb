@@ -79,13 +79,11 @@ Public Class UnInstall
             txtUserID.Enabled = Not chkIntSec.Checked
             txtPwd.Enabled = Not chkIntSec.Checked
             chkIntSec.Enabled = True
-            Dim Context As String = FindInstance(MeineServer.Text)
             UnInstallDB.Enabled = True
         Else
             txtUserID.Enabled = False
             txtPwd.Enabled = False
             chkIntSec.Enabled = False
-            Dim Context As String = ""
             UnInstallDB.Enabled = False
         End If
     End Sub
