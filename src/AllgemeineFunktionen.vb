@@ -799,14 +799,14 @@ AlleVerknuepfungenAnlegenError:
         Setup.Enabled = False
 
         If Server_Vorhanden() <> "" Then
-            Setup.OfficePfad.Text = "Es gibt erreichbare SQL Server auf Ihrem Computer: " & vbCrLf & gAlleServer & vbCrLf & vbCrLf &
+            Setup.Hinweistext.Text = "Es gibt erreichbare SQL Server auf Ihrem Computer: " & vbCrLf & gAlleServer & vbCrLf & vbCrLf &
                 "Wenn Sie KPPPT auf einem dieser Server installieren wollen," & vbCrLf &
                 "ist die Installation von SQL Server 2012 Express oder höher nicht notwendig."
         Else
-            Setup.OfficePfad.Text = "Es gibt keine erreichbaren SQL Server auf Ihrem Computer. " & vbCrLf &
+            Setup.Hinweistext.Text = "Es gibt keine erreichbaren SQL Server auf Ihrem Computer. " & vbCrLf &
             "Bitte installieren Sie als erstes einen SQL Server 2012 Express oder höher."
         End If
-        If GetMSAccessInformation.Contains("Fehler") Then Setup.OfficePfad.Text = Setup.OfficePfad.Text & vbCrLf & vbCrLf &
+        If GetMSAccessInformation.Contains("Fehler") Then Setup.Hinweistext.Text = Setup.Hinweistext.Text & vbCrLf & vbCrLf &
         "Keine passende Access-Version gefunden, " & vbCrLf &
             "bitte installieren Sie die Runtime-Version."
         Setup.MSSQLOLEDB.Enabled = MSOLEDBSQLNichtInstalliert()

@@ -26,7 +26,7 @@ Partial Class Setup
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
         Me.Willkommen = New System.Windows.Forms.Label()
         Me.Starttext = New System.Windows.Forms.Label()
-        Me.OfficePfad = New System.Windows.Forms.TextBox()
+        Me.Hinweistext = New System.Windows.Forms.TextBox()
         Me.LocalServers = New System.Windows.Forms.ComboBox()
         Me.MSSQLOLEDB = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
@@ -73,23 +73,23 @@ Partial Class Setup
         Me.Starttext.TabIndex = 3
         Me.Starttext.Text = "Folgende Komponenten können installiert werden:"
         '
-        'OfficePfad
+        'Hinweistext
         '
-        Me.OfficePfad.AcceptsReturn = True
-        Me.OfficePfad.AcceptsTab = True
-        Me.OfficePfad.BackColor = System.Drawing.SystemColors.HighlightText
-        Me.OfficePfad.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.OfficePfad.ForeColor = System.Drawing.Color.Black
-        Me.OfficePfad.Location = New System.Drawing.Point(17, 154)
-        Me.OfficePfad.MaximumSize = New System.Drawing.Size(1800, 300)
-        Me.OfficePfad.MinimumSize = New System.Drawing.Size(776, 60)
-        Me.OfficePfad.Multiline = True
-        Me.OfficePfad.Name = "OfficePfad"
-        Me.OfficePfad.ReadOnly = True
-        Me.OfficePfad.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.OfficePfad.Size = New System.Drawing.Size(885, 150)
-        Me.OfficePfad.TabIndex = 10
-        Me.OfficePfad.TabStop = False
+        Me.Hinweistext.AcceptsReturn = True
+        Me.Hinweistext.AcceptsTab = True
+        Me.Hinweistext.BackColor = System.Drawing.SystemColors.HighlightText
+        Me.Hinweistext.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Hinweistext.ForeColor = System.Drawing.Color.Black
+        Me.Hinweistext.Location = New System.Drawing.Point(17, 154)
+        Me.Hinweistext.MaximumSize = New System.Drawing.Size(1800, 300)
+        Me.Hinweistext.MinimumSize = New System.Drawing.Size(776, 60)
+        Me.Hinweistext.Multiline = True
+        Me.Hinweistext.Name = "Hinweistext"
+        Me.Hinweistext.ReadOnly = True
+        Me.Hinweistext.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.Hinweistext.Size = New System.Drawing.Size(885, 150)
+        Me.Hinweistext.TabIndex = 10
+        Me.Hinweistext.TabStop = False
         '
         'LocalServers
         '
@@ -229,7 +229,7 @@ Partial Class Setup
         Me.Controls.Add(Me.Frontend_Installation)
         Me.Controls.Add(Me.Abbrechen)
         Me.Controls.Add(Me.LocalServers)
-        Me.Controls.Add(Me.OfficePfad)
+        Me.Controls.Add(Me.Hinweistext)
         Me.Controls.Add(Me.Starttext)
         Me.Controls.Add(Me.Willkommen)
         Me.Controls.Add(Me.PictureBox1)
@@ -246,7 +246,7 @@ Partial Class Setup
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents Willkommen As System.Windows.Forms.Label
     Friend WithEvents Starttext As System.Windows.Forms.Label
-    Friend WithEvents OfficePfad As System.Windows.Forms.TextBox
+    Friend WithEvents Hinweistext As System.Windows.Forms.TextBox
     Friend WithEvents LocalServers As System.Windows.Forms.ComboBox
     Friend WithEvents MSSQLOLEDB As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label

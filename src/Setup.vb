@@ -28,7 +28,7 @@ Public Class Setup
         If gProvider = "" Then
             SQLDB.Enabled = False
             Frontend_Installation.Enabled = False
-            OfficePfad.Text = "Die Provider MSOLEDBSQL und MSODBCSQL konnten nicht gefunden werden, bitte installieren Sie zunächst diese Provider."
+            Hinweistext.Text = "Die Provider MSOLEDBSQL und MSODBCSQL konnten nicht gefunden werden, bitte installieren Sie zunächst diese Provider."
         Else
             System_pruefen()
         End If

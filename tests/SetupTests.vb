@@ -9,7 +9,7 @@ Public Class SetupTests
         Assert.False(mySetup.SQLDB.Enabled)
         Assert.False(mySetup.Frontend_Installation.Enabled)
         Assert.True(mySetup.MSSQLOLEDB.Enabled)
-        Assert.Contains("MSOLEDBSQL und MSODBCSQL", mySetup.OfficePfad.Text)
+        Assert.Contains("MSOLEDBSQL und MSODBCSQL", mySetup.Hinweistext.Text)
     End Sub
 
     <Fact>
@@ -19,7 +19,7 @@ Public Class SetupTests
         Assert.True(mySetup.Frontend_Installation.Enabled)
         Assert.False(mySetup.MSSQLODBC.Enabled)
         Assert.Equal("Hinweise zur Installation:", mySetup.Starttext.Text)
-        Assert.Contains("keine erreichbaren SQL Server", mySetup.OfficePfad.Text)
+        Assert.Contains("keine erreichbaren SQL Server", mySetup.Hinweistext.Text)
     End Sub
 
     <Fact>

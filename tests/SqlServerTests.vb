@@ -83,7 +83,7 @@ Public Class SqlServerTests
     Public Sub Die_Systempruefung_findet_den_Server()
         Dim mySetup = Setup_starten(OLEDBSchluessel, ODBCSchluessel)
         Assert.Equal({Environment.MachineName}, mySetup.LocalServers.Items.Cast(Of String))
-        Assert.Contains("Es gibt erreichbare SQL Server auf Ihrem Computer: " & vbCrLf & vbCrLf & Environment.MachineName, mySetup.OfficePfad.Text)
+        Assert.Contains("Es gibt erreichbare SQL Server auf Ihrem Computer: " & vbCrLf & vbCrLf & Environment.MachineName, mySetup.Hinweistext.Text)
     End Sub
 
     <Fact>
